@@ -26,7 +26,7 @@ Public MustInherit Class DataProvider
     Private Shared Sub CreateProvider()
         ' The concrete type comes from the "data" provider configuration. Instance returns
         ' whatever this cast produced, and it is never re-created later.
-        objProvider = CType(Framework.Reflection.CreateObject("data", "SYBEVAN.Modules.SYBEVAN_LogIn", ""), DataProvider)
+        objProvider = CType(Framework.Reflection.CreateObject("data", "SYBEVAN.Modules.LogIn", ""), DataProvider)
     End Sub
 
     ' return the provider

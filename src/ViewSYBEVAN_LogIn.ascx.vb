@@ -266,7 +266,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                         Dim objuser As UserInfo = UserController.GetUserByName(Me.PortalId, "host")
                         Dim emailContent As String = ""
                         emailContent = "<br/>A new user registered on site.- Below Are The Detail Of New User <br/><br/>" + UserRegisteredMsg + "<br/><br/>"
-                        SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_Subject") & emailContent)
+                        SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_BodyContent") & emailContent)
                     End If
 
                     CreateFacebookUserAccount(UserFaceBookName, fName, lName, FbuId)
@@ -340,7 +340,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                         Dim objuser As UserInfo = UserController.GetUserByName(Me.PortalId, "host")
                         Dim emailContent As String = ""
                         emailContent = "<br/>A new user registered on site.- Below Are The Detail Of New User <br/><br/>" + UserRegisteredMsg + "<br/><br/>"
-                        SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_Subject") & emailContent)
+                        SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_BodyContent") & emailContent)
                     End If
 
                     CreateTwitterUserAccount(twitterUserName, _userAccessToken.UserId)
@@ -409,7 +409,7 @@ Partial Public Class ViewSYBEVAN_LogIn
 
 
                         Dim xml As String = "<?xml version=""1.0"" encoding=""UTF-8""?>"
-                        xml += "<current-status>It's really working .</current-status>"
+                        xml += "<current-status>" & CStr(modSet("LinkedinUserStatus")) & "</current-status>"
                         _oauth.APIWebRequest("PUT", "http://api.linkedin.com/v1/people/~/current-status", xml)
 
                     End If
@@ -424,7 +424,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                         Dim objuser As UserInfo = UserController.GetUserByName(Me.PortalId, "host")
                         Dim emailContent As String = ""
                         emailContent = "<br/>A new user registered on site.- Below Are The Detail Of New User <br/><br/>" + UserRegisteredMsg + "<br/><br/>"
-                        SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_Subject") & emailContent)
+                        SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_BodyContent") & emailContent)
                     End If
 
                     CreateLinkedinUserAccount(linkedinUserName, fname, lname, "")
@@ -457,7 +457,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                 Dim objuser As UserInfo = UserController.GetUserByName(Me.PortalId, "host")
                 Dim emailContent As String = ""
                 emailContent = "<br/>A new user registered on site.- Below Are The Detail Of New User <br/><br/>" + UserRegisteredMsg + "<br/><br/>"
-                SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_Subject") & emailContent)
+                SendEmail(objuser.Email, CStr(modSet("Email_Subject")), modSet("Email_BodyContent") & emailContent)
             End If
 
         End If
@@ -751,8 +751,8 @@ Partial Public Class ViewSYBEVAN_LogIn
 
         If (Not authenticated) Then
 
-            ' Login failure
-            strMsg2 = "faliure,Login Failed; remember that Passwords are case sensitive"
+            ' Login failure; an unapproved account keeps its own message
+            If loginStatus <> UserLoginStatus.LOGIN_USERNOTAPPROVED Then strMsg2 = "faliure,Login Failed; remember that Passwords are case sensitive"
             lblMsg.Text = strMsg2
             lblMsg.Visible = True
 
