@@ -907,6 +907,8 @@ Partial Public Class ViewSYBEVAN_LogIn
         sendStream = oWB.GetRequestStream()
         sendStream.Write(laPostData, 0, laPostData.Length)
         sendStream.Close()
+        ' Read the answer, which frees the connection: unread ones use up the connections to the site.
+        oWB.GetResponse().Close()
     End Sub
 
     Protected Sub cmdRegister_Click(sender As Object, e As EventArgs) Handles cmdRegister.Click
