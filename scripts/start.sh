@@ -42,7 +42,7 @@ start() { # name, command...
   echo $! >"$run/$name.pid"
 }
 start smtp mono stubs/SmtpServer/bin/Release/SmtpServer.exe 2525 "$run/certs/server.p12" smtp "$run/mail"
-start services mono stubs/SignInServices/bin/Release/SignInServices.exe http://127.0.0.1:8091/ "$run/services.log"
+start signin mono stubs/SignInServices/bin/Release/SignInServices.exe http://127.0.0.1:8091/ "$run/services.log"
 start fastcgi fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:9000
 
 cat >"$run/nginx.conf" <<CONF
