@@ -20,12 +20,12 @@ Public Class oAuthFacebook
         Return "https://graph.facebook.com/oauth/authorize?client_id=" & ConsumerKey & "&redirect_uri=" & HttpUtility.UrlEncode(CallbackURL)
     End Function
 
-    Public Sub AccessTokenGet(code As String)
+    Public Sub AccessTokenGet(ByVal code As String)
         Dim answer = WebRequest(Method.GET, "https://graph.facebook.com/oauth/access_token?client_id=" & ConsumerKey & "&redirect_uri=" & HttpUtility.UrlEncode(CallbackURL) & "&client_secret=" & ConsumerSecret & "&code=" & code, String.Empty)
         Token = If(CStr(JObject.Parse(answer)("access_token")), "")
     End Sub
 
-    Public Function WebRequest(method As Method, url As String, postData As String) As String
+    Public Function WebRequest(ByVal method As Method, ByVal url As String, ByVal postData As String) As String
         Dim req = System.Net.WebRequest.Create(url)
         req.Method = method.ToString()
         If method = oAuthFacebook.Method.POST Then

@@ -15,7 +15,7 @@ Public Class oAuthLinkedIn
         Get
             Return _linkedinConsumerKey
         End Get
-        Set(value As String)
+        Set(ByVal value As String)
             _linkedinConsumerKey = value
         End Set
     End Property
@@ -24,7 +24,7 @@ Public Class oAuthLinkedIn
         Get
             Return _linkedinConsumerSecret
         End Get
-        Set(value As String)
+        Set(ByVal value As String)
             _linkedinConsumerSecret = value
         End Set
     End Property
@@ -34,21 +34,21 @@ Public Class oAuthLinkedIn
         Return "https://www.linkedin.com/uas/oauth/authorize?oauth_token=" & Token
     End Function
 
-    Public Sub AccessTokenGet(token As String)
+    Public Sub AccessTokenGet(ByVal token As String)
         ReadTokens(Send("POST", "https://api.linkedin.com/uas/oauth/accessToken", New Dictionary(Of String, String) From {{"oauth_token", token}, {"oauth_verifier", Verifier}}, TokenSecret, Nothing))
     End Sub
 
-    Public Function APIWebRequest(method As String, url As String, postData As String) As String
+    Public Function APIWebRequest(ByVal method As String, ByVal url As String, ByVal postData As String) As String
         Return Send(method, url, New Dictionary(Of String, String) From {{"oauth_token", Token}}, TokenSecret, postData)
     End Function
 
-    Private Sub ReadTokens(answer As String)
+    Private Sub ReadTokens(ByVal answer As String)
         Dim q = HttpUtility.ParseQueryString(answer)
         Token = q("oauth_token")
         TokenSecret = q("oauth_token_secret")
     End Sub
 
-    Private Function Send(method As String, url As String, o As Dictionary(Of String, String), tokenSecret As String, body As String) As String
+    Private Function Send(ByVal method As String, ByVal url As String, ByVal o As Dictionary(Of String, String), ByVal tokenSecret As String, ByVal body As String) As String
         o("oauth_consumer_key") = _linkedinConsumerKey
         o("oauth_nonce") = Guid.NewGuid().ToString("N")
         o("oauth_signature_method") = "HMAC-SHA1"
@@ -69,7 +69,7 @@ Public Class oAuthLinkedIn
     End Function
 
     ' RFC 5849 3.4: the URL's query joins the parameters, sorted by encoded name then value; key is secret&tokenSecret.
-    Private Shared Function Sign(method As String, url As String, parameters As IEnumerable(Of KeyValuePair(Of String, String)), consumerSecret As String, tokenSecret As String) As String
+    Private Shared Function Sign(ByVal method As String, ByVal url As String, ByVal parameters As IEnumerable(Of KeyValuePair(Of String, String)), ByVal consumerSecret As String, ByVal tokenSecret As String) As String
         Dim u As New Uri(url), q = HttpUtility.ParseQueryString(u.Query.TrimStart("?"c))
         Dim all = parameters.Select(Function(p) {Enc(p.Key), Enc(p.Value)}).ToList()
         For Each k In q.AllKeys
@@ -85,7 +85,7 @@ Public Class oAuthLinkedIn
     End Function
 
     ' RFC 5849 3.6: keep A-Z a-z 0-9 - . _ ~, every other UTF-8 byte as %XX.
-    Private Shared Function Enc(s As String) As String
+    Private Shared Function Enc(ByVal s As String) As String
         Dim sb As New StringBuilder()
         For Each b In Encoding.UTF8.GetBytes(If(s, ""))
             If b < 128 AndAlso Char.IsLetterOrDigit(ChrW(b)) OrElse "-._~".Contains(ChrW(b)) Then sb.Append(ChrW(b)) Else sb.Append("%" & b.ToString("X2"))
