@@ -60,7 +60,7 @@ Namespace Twitterizer
         End Function
 
         ' RFC 5849 3.4 signature (base64 HMAC-SHA1): the URL's query joins the parameters, sorted by encoded name then value.
-        Public Shared Function Sign(method As String, url As String, parameters As IEnumerable(Of KeyValuePair(Of String, String)), consumerSecret As String, tokenSecret As String) As String
+        Private Shared Function Sign(method As String, url As String, parameters As IEnumerable(Of KeyValuePair(Of String, String)), consumerSecret As String, tokenSecret As String) As String
             Dim u As New Uri(url), q = HttpUtility.ParseQueryString(u.Query.TrimStart("?"c))
             Dim all = parameters.Select(Function(p) {Encode(p.Key), Encode(p.Value)}).ToList()
             For Each k In q.AllKeys
