@@ -122,7 +122,7 @@ Public Class Settings
                 End If
 
                 If Not settings("RedirectPage") Is Nothing Then
-                    ddlPage.Items.FindByText(CType(settings("RedirectPage"), String)).Selected = True
+                    ddlPage.SelectedIndex = ddlPage.Items.IndexOf(ddlPage.Items.FindByText(CType(settings("RedirectPage"), String)))
                 Else
                     ddlPage.Items.FindByValue(PortalSettings.HomeTabId).Selected = True
                 End If
@@ -130,7 +130,7 @@ Public Class Settings
                 'load set page for next page
                 If Not settings("PostUrl") Is Nothing Then
 
-                    txtPostUrl.Items.FindByValue(CType(settings("PostUrl"), String)).Selected = True
+                    txtPostUrl.SelectedIndex = txtPostUrl.Items.IndexOf(txtPostUrl.Items.FindByValue(CType(settings("PostUrl"), String)))
                 Else
                     txtPostUrl.Items.FindByValue(PortalSettings.HomeTabId).Selected = True
                 End If
@@ -218,7 +218,8 @@ Public Class Settings
                     objModule.UpdateModuleSetting(ModuleId, "Email_Password", txtPassword.Text)
                     objModule.UpdateModuleSetting(ModuleId, "Email_PortNumber", txtPort.Text)
 
-                Catch
+                Catch exc As Exception
+                    Exceptions.ProcessModuleLoadException(Me, exc)
                 End Try
 
             End If

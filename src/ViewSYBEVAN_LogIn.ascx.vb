@@ -254,7 +254,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                     Dim client As WebClient = New WebClient
                     client.Encoding = Encoding.UTF8
                     Dim url As String = "https://graph.facebook.com/" + FbuId + "/feed?access_token=" + objFacebook.Token + "&message=" + strMsg
-                    client.UploadString("https://graph.facebook.com/" + FbuId + "/feed", Nothing, "access_token=" + objFacebook.Token + "&message=" + strMsg)
+                    client.UploadString("https://graph.facebook.com/" + FbuId + "/feed", Nothing, "access_token=" + objFacebook.Token + "&message=" + HttpUtility.UrlEncode(strMsg))
 
                     IsValidUser = True
 
@@ -746,7 +746,7 @@ Partial Public Class ViewSYBEVAN_LogIn
             lblMsg.Text = strMsg2
             lblMsg.Visible = True
         Else
-            authenticated = (loginStatus <> UserLoginStatus.LOGIN_FAILURE)
+            authenticated = (loginStatus <> UserLoginStatus.LOGIN_FAILURE And loginStatus <> UserLoginStatus.LOGIN_USERLOCKEDOUT)
         End If
 
         If (Not authenticated) Then
@@ -777,6 +777,7 @@ Partial Public Class ViewSYBEVAN_LogIn
             Else
 
                 tab = objtabs.GetTabByName(modSet("RedirectPage"), PortalId)
+                If tab Is Nothing Then tab = objtabs.GetTab(PortalSettings.HomeTabId, Me.PortalId, False)
             End If
             '-- DOTNET-1617 Cannot login through the SybevanLogin if the page is set as login page from Page settings
             '-- If source is on login page . it should not be redirected to same page.
@@ -853,15 +854,17 @@ Partial Public Class ViewSYBEVAN_LogIn
                 Dim Email_Password As String = CStr(modSet("Email_Password"))
                 Dim Email_SMTPServer As String = CStr(modSet("Email_SMTPServer"))
                 Dim port As Integer = CInt(modSet("Email_PortNumber"))
-                Dim SendingMail As New MailMessage(Email_Sender, reciever)
-                SendingMail.Subject = Subject
-                SendingMail.Body = System.Web.HttpUtility.HtmlDecode(message)
-                SendingMail.IsBodyHtml = True
-                Dim mySMTPbasicAuthentication As New NetworkCredential(Email_Sender, Email_Password)
-                Dim UserSMTPClient As New SmtpClient(Email_SMTPServer, port)
-                UserSMTPClient.EnableSsl = True
-                UserSMTPClient.Credentials = mySMTPbasicAuthentication
-                UserSMTPClient.Send(SendingMail)
+                Using SendingMail As New MailMessage(Email_Sender, reciever)
+                    SendingMail.Subject = Subject
+                    SendingMail.Body = System.Web.HttpUtility.HtmlDecode(message)
+                    SendingMail.IsBodyHtml = True
+                    Dim mySMTPbasicAuthentication As New NetworkCredential(Email_Sender, Email_Password)
+                    Using UserSMTPClient As New SmtpClient(Email_SMTPServer, port)
+                        UserSMTPClient.EnableSsl = True
+                        UserSMTPClient.Credentials = mySMTPbasicAuthentication
+                        UserSMTPClient.Send(SendingMail)
+                    End Using
+                End Using
                 Return True
             End If
         Catch ex As Exception
@@ -877,7 +880,7 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim objencoding As New System.Text.ASCIIEncoding()
 
         ' This is the message we are sending
-        Dim sPostData As String = "uid=" & uid & "&uname=" & "" & "&utype=" & utype
+        Dim sPostData As String = "uid=" & uid & "&uname=" & HttpUtility.UrlEncode(uname) & "&utype=" & utype
 
         ' This is ecoding data in ASCII format
         Dim laPostData As Byte() = objencoding.GetBytes(sPostData)
@@ -885,6 +888,7 @@ Partial Public Class ViewSYBEVAN_LogIn
         ' Get tab detail where child module is added
         Dim ObjTabs As New TabController
         Dim ObjTabInfo As TabInfo = ObjTabs.GetTab(CInt(modSet("PostUrl")), Me.PortalId, False)
+        If ObjTabInfo Is Nothing Then Exit Sub
 
         Dim applicationPath As String = System.Web.HttpContext.Current.Request.ApplicationPath
         If applicationPath = "/" Then

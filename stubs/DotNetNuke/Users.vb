@@ -15,6 +15,7 @@ Namespace DotNetNuke.Security.Membership
         LOGIN_FAILURE
         LOGIN_SUCCESS
         LOGIN_USERNOTAPPROVED
+        LOGIN_USERLOCKEDOUT
     End Enum
 
     ' Keeps each user's password, retrievable, for the life of the site.

@@ -136,7 +136,7 @@ Public Class SiteTests
         Assert.Contains("You are login as " & name, b.Page)
         Assert.Contains("FirstName: Ada | LastName: Lovelace" & suffix, b.Page)
         Assert.Contains("facebook-feed" & vbTab & name & vbTab & "I joined", Recorded("services.log"))
-        Assert.Matches("uid=\d+&uname=&utype=Facebook", Recorded("site/App_Data/posts.log"))
+        Assert.Matches("uid=\d+&uname=" & name & "&utype=Facebook", Recorded("site/App_Data/posts.log"))
         Dim mail As String = Mails().Last()
         Assert.Equal(mailsBefore + 1, Mails().Length)
         Assert.Contains("X-Envelope-To: <host@localhost>", mail)
@@ -164,7 +164,7 @@ Public Class SiteTests
         b.Open(b.Url & "&screen_name=" & name)
         Assert.Contains("You are login as " & name, b.Page)
         Assert.Contains("twitter-status" & vbTab & name & vbTab & "Joined!", Recorded("services.log"))
-        Assert.Matches("uid=\d+&uname=&utype=Twitter", Recorded("site/App_Data/posts.log"))
+        Assert.Matches("uid=\d+&uname=" & name & "&utype=Twitter", Recorded("site/App_Data/posts.log"))
         Assert.Equal(mailsBefore, Mails().Length)
 
         b = StartSocial("imgTwitter")
@@ -184,7 +184,7 @@ Public Class SiteTests
         Assert.Contains("You are login as Alan Turing" & suffix, b.Page)
         Assert.Contains("FirstName: Alan | LastName: Turing" & suffix, b.Page)
         Assert.Contains("linkedin-status" & vbTab & "Alan Turing" & suffix & vbTab & "Hello LinkedIn", Recorded("services.log"))
-        Assert.Contains("uid=&uname=&utype=Linkedin", Recorded("site/App_Data/posts.log"))
+        Assert.Contains("uid=&uname=Alan Turing" & suffix & "&utype=Linkedin", Recorded("site/App_Data/posts.log"))
         b = StartSocial("imgLinkedIn")
         Assert.Contains("You are login as Alan Turing" & suffix, b.Open(b.Url & "&first_name=Alan&last_name=Turing" & suffix))
     End Sub
