@@ -249,12 +249,14 @@ Partial Public Class ViewSYBEVAN_LogIn
                 If (user Is Nothing) Then
 
                     'REGISTERING NEW USER HERE
-                    Dim strMsg As String = CStr(modSet("FacebookUsersWallPost"))
+                    If (modSet("FacebookUpdateUsersWallPost") = True) Then
+                        Dim strMsg As String = CStr(modSet("FacebookUsersWallPost"))
 
-                    Dim client As WebClient = New WebClient
-                    client.Encoding = Encoding.UTF8
-                    Dim url As String = "https://graph.facebook.com/" + FbuId + "/feed?access_token=" + objFacebook.Token + "&message=" + strMsg
-                    client.UploadString("https://graph.facebook.com/" + FbuId + "/feed", Nothing, "access_token=" + objFacebook.Token + "&message=" + HttpUtility.UrlEncode(strMsg))
+                        Dim client As WebClient = New WebClient
+                        client.Encoding = Encoding.UTF8
+                        Dim url As String = "https://graph.facebook.com/" + FbuId + "/feed?access_token=" + objFacebook.Token + "&message=" + strMsg
+                        client.UploadString("https://graph.facebook.com/" + FbuId + "/feed", Nothing, "access_token=" + objFacebook.Token + "&message=" + HttpUtility.UrlEncode(strMsg))
+                    End If
 
                     IsValidUser = True
 

@@ -34,7 +34,7 @@ Public Class SiteTests
     ' Keys, visible buttons, posts asked for, new users' data to Welcome, mail to the stand-in.
     Private Shared Function SocialSettings(ByVal mail As Boolean) As Dictionary(Of String, String)
         Return Values("chkFacebookVisible", "on", "chkTwitterVisible", "on", "chkLinkedinVisible", "on", "txtLoginErrorMsg", "Account closed",
-            "txtFacebookApiKey", "fbkey", "txtFacebookAppSecret", "fbsecret", "txtFacebookPostWall", "I joined",
+            "txtFacebookApiKey", "fbkey", "txtFacebookAppSecret", "fbsecret", "chkFacebookPostWall", "on", "txtFacebookPostWall", "I joined",
             "txtTwitterConsumerKey", "twkey", "txtTwitterConsumerSecret", "twsecret", "chkTwitterUpdateUsersTweet", "on", "txtTwitterUsersTweet", "Joined!",
             "txtLinkedinApiKey", "lnkey", "txtLinkedinSecretKey", "lnsecret", "chkLinkedinUpdateUsersStatus", "on", "txtLinkedinUserStatus", "Hello LinkedIn",
             "ddlPage", "3", "txtPostUrl", "3", "txtSubject", If(mail, "New member", ""), "txtBody", If(mail, "Somebody joined", ""),
@@ -152,6 +152,11 @@ Public Class SiteTests
 
         Dim gone As Browser = StartSocial("imgFacebook")
         Assert.Contains("Account closed", gone.Open(gone.Url & "&name=Gone%20Person"))
+
+        SaveSettings(Values("chkFacebookPostWall", Nothing))
+        Dim quiet As Browser = StartSocial("imgFacebook")
+        Assert.Contains("You are login as quiet" & suffix, quiet.Open(quiet.Url & "&name=quiet" & suffix))
+        Assert.DoesNotContain("feed" & vbTab & "quiet" & suffix, Recorded("services.log"))
     End Sub
 
     <Fact>
