@@ -372,8 +372,8 @@ Partial Public Class ViewSYBEVAN_LogIn
 
             If (Not authToken Is Nothing And Not authVerifier Is Nothing) Then
 
-                _oauth._linkedinConsumerKey = CStr(modSet("LinkedinApiKey"))
-                _oauth._linkedinConsumerSecret = CStr(modSet("LinkedinSecretKey"))
+                _oauth.ConsumerKey = CStr(modSet("LinkedinApiKey"))
+                _oauth.ConsumerSecret = CStr(modSet("LinkedinSecretKey"))
                 _oauth.Token = authToken
                 _oauth.TokenSecret = CStr(Application("reuqestTokenSecret"))
                 _oauth.Verifier = authVerifier
@@ -800,8 +800,8 @@ Partial Public Class ViewSYBEVAN_LogIn
 
         If (CStr(modSet("LinkedinApiKey")) <> "" And CStr(modSet("LinkedinSecretKey")) <> "") Then
 
-            _oauth._linkedinConsumerKey = CStr(modSet("LinkedinApiKey"))
-            _oauth._linkedinConsumerSecret = CStr(modSet("LinkedinSecretKey"))
+            _oauth.ConsumerKey = CStr(modSet("LinkedinApiKey"))
+            _oauth.ConsumerSecret = CStr(modSet("LinkedinSecretKey"))
 
             Dim rValue As String = _oauth.AuthorizationLinkGet()
             Application("reuqestToken") = _oauth.Token

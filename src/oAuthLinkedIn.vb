@@ -5,29 +5,11 @@ Imports System.Text
 Imports System.Web
 
 Public Class oAuthLinkedIn
-    Public _linkedinConsumerKey As String
-    Public _linkedinConsumerSecret As String
+    Public Property ConsumerKey As String
+    Public Property ConsumerSecret As String
     Public Property Token As String = ""
     Public Property TokenSecret As String = ""
     Public Property Verifier As String = ""
-
-    Public Property ConsumerKey As String
-        Get
-            Return _linkedinConsumerKey
-        End Get
-        Set(ByVal value As String)
-            _linkedinConsumerKey = value
-        End Set
-    End Property
-
-    Public Property ConsumerSecret As String
-        Get
-            Return _linkedinConsumerSecret
-        End Get
-        Set(ByVal value As String)
-            _linkedinConsumerSecret = value
-        End Set
-    End Property
 
     Public Function AuthorizationLinkGet() As String
         ReadTokens(Send("POST", "https://api.linkedin.com/uas/oauth/requestToken", New Dictionary(Of String, String) From {{"oauth_callback", HttpContext.Current.Request.Url.ToString()}}, "", Nothing))
@@ -49,12 +31,12 @@ Public Class oAuthLinkedIn
     End Sub
 
     Private Function Send(ByVal method As String, ByVal url As String, ByVal o As Dictionary(Of String, String), ByVal tokenSecret As String, ByVal body As String) As String
-        o("oauth_consumer_key") = _linkedinConsumerKey
+        o("oauth_consumer_key") = ConsumerKey
         o("oauth_nonce") = Guid.NewGuid().ToString("N")
         o("oauth_signature_method") = "HMAC-SHA1"
         o("oauth_timestamp") = CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds).ToString()
         o("oauth_version") = "1.0"
-        o("oauth_signature") = Sign(method, url, o, _linkedinConsumerSecret, tokenSecret)
+        o("oauth_signature") = Sign(method, url, o, ConsumerSecret, tokenSecret)
         Dim req = System.Net.WebRequest.Create(url)
         req.Method = method
         req.Headers("Authorization") = "OAuth " & String.Join(", ", o.Select(Function(p) Enc(p.Key) & "=""" & Enc(p.Value) & """"))
