@@ -301,11 +301,11 @@ Partial Public Class ViewSYBEVAN_LogIn
                 Dim _consumerKey As String = CStr(modSet("TwitterConsumerKey"))
                 Dim _consumerSecret As String = CStr(modSet("TwitterConsumerSecret"))
 
-                Dim _accessToken As String = Me.Request.QueryString("oauth_token")
+                Dim _requestToken As String = Me.Request.QueryString("oauth_token")
                 Dim _verifier As String = Me.Request.QueryString("oauth_verifier")
 
                 ' Get the access token
-                Dim _userAccessToken As OAuthTokenResponse = OAuthUtility.GetAccessToken(_consumerKey, _consumerSecret, _accessToken, _verifier)
+                Dim _userAccessToken As OAuthTokenResponse = OAuthUtility.GetAccessToken(_consumerKey, _consumerSecret, _requestToken, _verifier)
                 user.PortalID = CInt(Me.PortalId)
                 Dim twitterUserName As String
 
@@ -375,7 +375,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                 _oauth.ConsumerKey = CStr(modSet("LinkedinApiKey"))
                 _oauth.ConsumerSecret = CStr(modSet("LinkedinSecretKey"))
                 _oauth.Token = authToken
-                _oauth.TokenSecret = CStr(Application("reuqestTokenSecret"))
+                _oauth.TokenSecret = CStr(Application("requestTokenSecret"))
                 _oauth.Verifier = authVerifier
                 _oauth.AccessTokenGet(authToken)
 
@@ -404,7 +404,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                     _oauth.ConsumerKey = CStr(modSet("LinkedinApiKey"))
                     _oauth.ConsumerSecret = CStr(modSet("LinkedinSecretKey"))
                     _oauth.Token = authToken
-                    _oauth.TokenSecret = CStr(Application("reuqestTokenSecret"))
+                    _oauth.TokenSecret = CStr(Application("requestTokenSecret"))
                     _oauth.Verifier = authVerifier
 
                     If (modSet("LinkedinUpdateUsersStatus") = True) Then
@@ -625,7 +625,7 @@ Partial Public Class ViewSYBEVAN_LogIn
     End Function
 
     ' this method is used to post a message to a Facebook user
-    Sub Facebool_PostOnUserWall(ByVal fbAccessToken As String, ByVal fname As String, ByVal WallMessage As String)
+    Sub Facebook_PostOnUserWall(ByVal fbAccessToken As String, ByVal fname As String, ByVal WallMessage As String)
 
         Dim responseText As String = ""
 
@@ -804,8 +804,8 @@ Partial Public Class ViewSYBEVAN_LogIn
             _oauth.ConsumerSecret = CStr(modSet("LinkedinSecretKey"))
 
             Dim rValue As String = _oauth.AuthorizationLinkGet()
-            Application("reuqestToken") = _oauth.Token
-            Application("reuqestTokenSecret") = _oauth.TokenSecret
+            Application("requestToken") = _oauth.Token
+            Application("requestTokenSecret") = _oauth.TokenSecret
             Application("oauthLink") = rValue
             Application("sn-session") = "linkedin"
             Response.Redirect(rValue)
@@ -845,7 +845,7 @@ Partial Public Class ViewSYBEVAN_LogIn
 
         Response.Redirect(objFacebook.AuthorizationLinkGet())
     End Sub
-    Public Function SendEmail(ByVal reciever As String, ByVal Subject As String, ByVal message As String)
+    Public Function SendEmail(ByVal receiver As String, ByVal Subject As String, ByVal message As String)
         Try
 
             Dim modSet As Hashtable
@@ -856,7 +856,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                 Dim Email_Password As String = CStr(modSet("Email_Password"))
                 Dim Email_SMTPServer As String = CStr(modSet("Email_SMTPServer"))
                 Dim port As Integer = CInt(modSet("Email_PortNumber"))
-                Using SendingMail As New MailMessage(Email_Sender, reciever)
+                Using SendingMail As New MailMessage(Email_Sender, receiver)
                     SendingMail.Subject = Subject
                     SendingMail.Body = System.Web.HttpUtility.HtmlDecode(message)
                     SendingMail.IsBodyHtml = True

@@ -30,16 +30,16 @@ Public Class oAuthLinkedIn
         TokenSecret = q("oauth_token_secret")
     End Sub
 
-    Private Function Send(ByVal method As String, ByVal url As String, ByVal o As Dictionary(Of String, String), ByVal tokenSecret As String, ByVal body As String) As String
-        o("oauth_consumer_key") = ConsumerKey
-        o("oauth_nonce") = Guid.NewGuid().ToString("N")
-        o("oauth_signature_method") = "HMAC-SHA1"
-        o("oauth_timestamp") = CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds).ToString()
-        o("oauth_version") = "1.0"
-        o("oauth_signature") = Sign(method, url, o, ConsumerSecret, tokenSecret)
+    Private Function Send(ByVal method As String, ByVal url As String, ByVal oauth As Dictionary(Of String, String), ByVal tokenSecret As String, ByVal body As String) As String
+        oauth("oauth_consumer_key") = ConsumerKey
+        oauth("oauth_nonce") = Guid.NewGuid().ToString("N")
+        oauth("oauth_signature_method") = "HMAC-SHA1"
+        oauth("oauth_timestamp") = CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds).ToString()
+        oauth("oauth_version") = "1.0"
+        oauth("oauth_signature") = Sign(method, url, oauth, ConsumerSecret, tokenSecret)
         Dim req = System.Net.WebRequest.Create(url)
         req.Method = method
-        req.Headers("Authorization") = "OAuth " & String.Join(", ", o.Select(Function(p) Enc(p.Key) & "=""" & Enc(p.Value) & """"))
+        req.Headers("Authorization") = "OAuth " & String.Join(", ", oauth.Select(Function(p) Enc(p.Key) & "=""" & Enc(p.Value) & """"))
         If body IsNot Nothing OrElse method = "POST" Then
             Dim b = Encoding.UTF8.GetBytes(If(body, ""))
             If body IsNot Nothing Then req.ContentType = "text/xml"

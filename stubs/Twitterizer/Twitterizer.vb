@@ -41,16 +41,16 @@ Namespace Twitterizer
         End Function
 
         ' Signs a form POST: oauth parameters in the Authorization header, body parameters form-encoded and signed too.
-        Friend Shared Function Post(url As String, consumerKey As String, consumerSecret As String, tokenSecret As String, o As Dictionary(Of String, String), body As Dictionary(Of String, String)) As String
-            o("oauth_consumer_key") = consumerKey
-            o("oauth_nonce") = Guid.NewGuid().ToString("N")
-            o("oauth_signature_method") = "HMAC-SHA1"
-            o("oauth_timestamp") = CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds).ToString()
-            o("oauth_version") = "1.0"
-            o("oauth_signature") = Sign("POST", url, o.Concat(body), consumerSecret, tokenSecret)
+        Friend Shared Function Post(url As String, consumerKey As String, consumerSecret As String, tokenSecret As String, oauth As Dictionary(Of String, String), body As Dictionary(Of String, String)) As String
+            oauth("oauth_consumer_key") = consumerKey
+            oauth("oauth_nonce") = Guid.NewGuid().ToString("N")
+            oauth("oauth_signature_method") = "HMAC-SHA1"
+            oauth("oauth_timestamp") = CLng((DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalSeconds).ToString()
+            oauth("oauth_version") = "1.0"
+            oauth("oauth_signature") = Sign("POST", url, oauth.Concat(body), consumerSecret, tokenSecret)
             Dim req = System.Net.WebRequest.Create(url)
             req.Method = "POST"
-            req.Headers("Authorization") = "OAuth " & String.Join(", ", o.Select(Function(p) Encode(p.Key) & "=""" & Encode(p.Value) & """"))
+            req.Headers("Authorization") = "OAuth " & String.Join(", ", oauth.Select(Function(p) Encode(p.Key) & "=""" & Encode(p.Value) & """"))
             req.ContentType = "application/x-www-form-urlencoded"
             Dim b = Encoding.UTF8.GetBytes(String.Join("&", body.Select(Function(p) Encode(p.Key) & "=" & Encode(p.Value))))
             Using s = req.GetRequestStream() : s.Write(b, 0, b.Length) : End Using
