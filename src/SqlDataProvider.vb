@@ -116,13 +116,13 @@ Public Class SqlDataProvider
         ' SqlHelper assigns the values to the procedure's parameters by position, so the
         ' argument order must match the procedure's declaration. The caller must close the
         ' returned reader to release its connection.
-        Return CType(SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetSYBEVAN_LogIns"), ModuleId), IDataReader)
+        Return SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetSYBEVAN_LogIns"), ModuleId)
 
     End Function
 
     Public Overrides Function GetSYBEVAN_LogIn(ByVal ModuleId As Integer, ByVal ItemId As Integer) As IDataReader
 
-        Return CType(SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetSYBEVAN_LogIn"), ModuleId, ItemId), IDataReader)
+        Return SqlHelper.ExecuteReader(ConnectionString, GetFullyQualifiedName("GetSYBEVAN_LogIn"), ModuleId, ItemId)
 
     End Function
 

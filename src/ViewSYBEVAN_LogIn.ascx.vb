@@ -306,7 +306,7 @@ Partial Public Class ViewSYBEVAN_LogIn
 
                 ' Get the access token
                 Dim _userAccessToken As OAuthTokenResponse = OAuthUtility.GetAccessToken(_consumerKey, _consumerSecret, _requestToken, _verifier)
-                user.PortalID = CInt(Me.PortalId)
+                user.PortalID = Me.PortalId
                 Dim twitterUserName As String
 
                 If (modSet("TwitterUserNamePrefix") <> "") Then
@@ -387,7 +387,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                 lnameparse = getFirstnameLastnameTextBack.Split(New String() {"<last-name>"}, StringSplitOptions.None)
                 Dim lname As String = lnameparse(1).Split("<"c)(0)
 
-                user.PortalID = CInt(Me.PortalId)
+                user.PortalID = Me.PortalId
                 Dim linkedinUserName As String
 
                 If (modSet("LinkedinUserNamePrefix") <> "") Then
@@ -509,11 +509,11 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim strMsg2 As String = ""
 
         Dim tmpUser As New UserInfo
-        tmpUser.PortalID = CInt(Me.PortalId)
+        tmpUser.PortalID = Me.PortalId
 
         Dim newUser As New UserInfo()
 
-        newUser.PortalID = CInt(Me.PortalId)
+        newUser.PortalID = Me.PortalId
         newUser.IsSuperUser = False
         newUser.Email = ""
         newUser.Username = Username
@@ -536,7 +536,7 @@ Partial Public Class ViewSYBEVAN_LogIn
         newUser.Membership = objMembership
 
         If (modSet("TwitterAltProfileField") <> "") Then
-            newUser.Profile.SetProfileProperty(modSet("TwitterAltProfileField"), twUserID.ToString)
+            newUser.Profile.SetProfileProperty(modSet("TwitterAltProfileField"), twUserID)
         End If
 
         If (modSet("TwitterUserstatus") <> "") Then
@@ -570,11 +570,11 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim strMsg2 As String = ""
 
         Dim tmpUser As New UserInfo
-        tmpUser.PortalID = CInt(Me.PortalId)
+        tmpUser.PortalID = Me.PortalId
 
         Dim newUser As New UserInfo()
 
-        newUser.PortalID = CInt(Me.PortalId)
+        newUser.PortalID = Me.PortalId
         newUser.IsSuperUser = False
         newUser.Email = ""
         newUser.Username = Username
@@ -597,7 +597,7 @@ Partial Public Class ViewSYBEVAN_LogIn
         newUser.Membership = objMembership
 
         If (modSet("LinkedinAltProfileField") <> "") Then
-            newUser.Profile.SetProfileProperty(modSet("LinkedinAltProfileField"), lnUserID.ToString)
+            newUser.Profile.SetProfileProperty(modSet("LinkedinAltProfileField"), lnUserID)
         End If
 
         If (modSet("LinkedinCreateUserstatus") <> "") Then
@@ -677,11 +677,11 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim strMsg2 As String = ""
 
         Dim tmpUser As New UserInfo
-        tmpUser.PortalID = CInt(Me.PortalId)
+        tmpUser.PortalID = Me.PortalId
 
         Dim newUser As New UserInfo()
 
-        newUser.PortalID = CInt(Me.PortalId)
+        newUser.PortalID = Me.PortalId
         newUser.IsSuperUser = False
         newUser.Email = ""
         newUser.Username = Username
@@ -704,7 +704,7 @@ Partial Public Class ViewSYBEVAN_LogIn
         newUser.Membership = objMembership
 
         If (modSet("FacebookAltProfileField") <> "") Then
-            newUser.Profile.SetProfileProperty(modSet("FacebookAltProfileField"), fUserID.ToString)
+            newUser.Profile.SetProfileProperty(modSet("FacebookAltProfileField"), fUserID)
         End If
 
         If (modSet("FacebookCreateUserstatus") <> "") Then
@@ -783,7 +783,7 @@ Partial Public Class ViewSYBEVAN_LogIn
             End If
             '-- DOTNET-1617 Cannot login through the SybevanLogin if the page is set as login page from Page settings
             '-- If source is on login page . it should not be redirected to same page.
-            If (tab.FullUrl <> Request.RawUrl.ToString()) Then
+            If (tab.FullUrl <> Request.RawUrl) Then
                 Response.Redirect(tab.FullUrl)
             Else
                 tab = objtabs.GetTab(TabId, Me.PortalId, False)
