@@ -169,7 +169,6 @@ Public Class Settings
     Public Overrides Sub UpdateSettings()
         Try
 
-            Dim objController As New DotNetNuke.Entities.Modules.ModuleController
             UpdateMySettings()
         Catch exc As Exception
             Exceptions.ProcessModuleLoadException(Me, exc)

@@ -41,7 +41,6 @@ Partial Public Class ViewSYBEVAN_LogIn
 #Region " Private Members "
     Dim objModules As New ModuleController
     Dim _oauth As New oAuthLinkedIn
-    Dim strTemplate As String
 
 #End Region
 
@@ -196,12 +195,11 @@ Partial Public Class ViewSYBEVAN_LogIn
 
     Sub SN_Login()
         Dim modSet As Hashtable
-        Dim user As New UserInfo
+        Dim user As UserInfo
         modSet = objModules.GetModuleSettings(Me.ModuleId)
         Dim IsValidUser = False
 
         Dim UserRegisteredMsg As String = ""
-        Dim FbFname As String = ""
 
         Dim objFacebook As New oAuthFacebook
         If (Me.Request("code") IsNot Nothing) Then
@@ -222,8 +220,6 @@ Partial Public Class ViewSYBEVAN_LogIn
             If (objFacebook.Token.Length > 0) Then
 
                 Dim FbuId As String = ""
-                Dim FbToken As String = objFacebook.Token
-                FbuId = objFacebook.UserId
 
                 Dim fbQuery As String = "https://graph.facebook.com/me?access_token=" + objFacebook.Token
                 Dim results As String
@@ -231,8 +227,7 @@ Partial Public Class ViewSYBEVAN_LogIn
                 results = objFacebook.WebRequest(oAuthFacebook.Method.GET, fbQuery, String.Empty)
 
 
-                Dim jsonObj As New JObject
-                jsonObj = JObject.Parse(results)
+                Dim jsonObj As JObject = JObject.Parse(results)
 
 
                 Dim UserFaceBookName As String = CType(jsonObj("name"), String)
@@ -254,7 +249,6 @@ Partial Public Class ViewSYBEVAN_LogIn
 
                         Dim client As WebClient = New WebClient
                         client.Encoding = Encoding.UTF8
-                        Dim url As String = "https://graph.facebook.com/" + FbuId + "/feed?access_token=" + objFacebook.Token + "&message=" + strMsg
                         client.UploadString("https://graph.facebook.com/" + FbuId + "/feed", Nothing, "access_token=" + objFacebook.Token + "&message=" + HttpUtility.UrlEncode(strMsg))
                     End If
 
@@ -306,7 +300,6 @@ Partial Public Class ViewSYBEVAN_LogIn
 
                 ' Get the access token
                 Dim _userAccessToken As OAuthTokenResponse = OAuthUtility.GetAccessToken(_consumerKey, _consumerSecret, _requestToken, _verifier)
-                user.PortalID = Me.PortalId
                 Dim twitterUserName As String
 
                 If (modSet("TwitterUserNamePrefix") <> "") Then
@@ -387,7 +380,6 @@ Partial Public Class ViewSYBEVAN_LogIn
                 lnameparse = getFirstnameLastnameTextBack.Split(New String() {"<last-name>"}, StringSplitOptions.None)
                 Dim lname As String = lnameparse(1).Split("<"c)(0)
 
-                user.PortalID = Me.PortalId
                 Dim linkedinUserName As String
 
                 If (modSet("LinkedinUserNamePrefix") <> "") Then
@@ -508,9 +500,6 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim strUserID = "-1"
         Dim strMsg2 As String = ""
 
-        Dim tmpUser As New UserInfo
-        tmpUser.PortalID = Me.PortalId
-
         Dim newUser As New UserInfo()
 
         newUser.PortalID = Me.PortalId
@@ -568,9 +557,6 @@ Partial Public Class ViewSYBEVAN_LogIn
 
         Dim strUserID = "-1"
         Dim strMsg2 As String = ""
-
-        Dim tmpUser As New UserInfo
-        tmpUser.PortalID = Me.PortalId
 
         Dim newUser As New UserInfo()
 
@@ -676,9 +662,6 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim strUserID = "-1"
         Dim strMsg2 As String = ""
 
-        Dim tmpUser As New UserInfo
-        tmpUser.PortalID = Me.PortalId
-
         Dim newUser As New UserInfo()
 
         newUser.PortalID = Me.PortalId
@@ -740,7 +723,6 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim objUserInfo As UserInfo = UserController.ValidateUser(CInt(PortalId), Username, Password, "DNN", "", PortalSettings.PortalName, HttpContext.Current.Request.ServerVariables("HTTP_X_FORWARDED_FOR"), loginStatus)
 
         Dim authenticated As Boolean = False
-        Dim message As String = Nothing
 
 
         If loginStatus = UserLoginStatus.LOGIN_USERNOTAPPROVED Then
@@ -764,9 +746,8 @@ Partial Public Class ViewSYBEVAN_LogIn
             UserController.UserLogin(CInt(PortalId), Username, Password, "", PortalSettings.PortalName, HttpContext.Current.Request.ServerVariables("HTTP_X_FORWARDED_FOR"), loginStatus, rememberme.Checked)
 
             ' Populate user info object
-            Dim objLUserInfo As New UserInfo
             '-- As the above userlogin method not returning the userinfo object we need to get it again.
-            objLUserInfo = UserController.GetUserByName(CInt(PortalId), Username)
+            Dim objLUserInfo As UserInfo = UserController.GetUserByName(CInt(PortalId), Username)
             strMsg2 = "sucess," & objLUserInfo.UserID
 
 
@@ -832,12 +813,6 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim objtab As TabInfo
         objtab = objtabs.GetTab(Me.TabId, Me.PortalId, False)
 
-        Dim ApplicationPath As String = System.Web.HttpContext.Current.Request.ApplicationPath
-        If ApplicationPath = "/" Then
-            ApplicationPath = ""
-        Else
-            ApplicationPath = ApplicationPath & "/"
-        End If
         objFacebook.CallbackURL = objtab.FullUrl
 
         objFacebook.ConsumerKey = CStr(modSet("FacebookApiKey"))
@@ -892,12 +867,6 @@ Partial Public Class ViewSYBEVAN_LogIn
         Dim ObjTabInfo As TabInfo = ObjTabs.GetTab(CInt(modSet("PostUrl")), Me.PortalId, False)
         If ObjTabInfo Is Nothing Then Exit Sub
 
-        Dim applicationPath As String = System.Web.HttpContext.Current.Request.ApplicationPath
-        If applicationPath = "/" Then
-            applicationPath = ""
-        Else
-            applicationPath &= "/"
-        End If
         Dim strURL As String = ObjTabInfo.FullUrl
 
         Dim oWB As HttpWebRequest

@@ -14,7 +14,6 @@ Public Class oAuthFacebook
     Public Property ConsumerKey As String
     Public Property ConsumerSecret As String
     Public Property Token As String = ""
-    Public Property UserId As String
 
     Public Function AuthorizationLinkGet() As String
         Return "https://graph.facebook.com/oauth/authorize?client_id=" & ConsumerKey & "&redirect_uri=" & HttpUtility.UrlEncode(CallbackURL)
