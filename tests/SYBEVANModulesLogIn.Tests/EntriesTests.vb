@@ -1,4 +1,4 @@
-' Jobs J12-J16: the entries of a module through SYBEVAN_LogInController, as the portal calls it
+' The entries of a module through SYBEVAN_LogInController, as the portal calls it
 ' for its content, search, export and import, on the PostgreSQL schema; and the view's
 ' IActionable and Enabled members.
 Imports DotNetNuke.Entities.Modules

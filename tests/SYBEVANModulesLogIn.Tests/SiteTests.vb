@@ -1,4 +1,4 @@
-' Jobs J1-J11 run the way their users run them: HTTP against the started site (scripts/start.sh),
+' The sign-in view and the settings, used the way their users use them: HTTP against the started site (scripts/start.sh),
 ' with the sign-in services' and the mail server's stand-ins behind it.
 Imports System.IO
 Imports System.Text.RegularExpressions
